@@ -100,7 +100,7 @@ Public Class frmSettings
             Dim sStatus As String = ""
             Dim colMyProcess As New ServiceController
             With colMyProcess
-                .ServiceName = "GRPCService"
+                .ServiceName = txtServiceServiceName.Text
                 .MachineName = "."
                 .Refresh()
                 Select Case .Status
@@ -164,7 +164,7 @@ Public Class frmSettings
 
                 Dim wclNew As New WebClient
 
-                wclNew.DownloadFile("https://updates.example/zips/Tools/RENRAVO-ProcControl/RENRAVO-ProcControl_Install.exe", msTargetForDownloadUpdateFile)
+                wclNew.DownloadFile(ReadIni("Settings", "UpdateUrl", "https://updates.example/zips/Tools/RENRAVO-ProcControl/RENRAVO-ProcControl_Install.exe"), msTargetForDownloadUpdateFile)
 
                 wclNew.Dispose()
                 wclNew = Nothing

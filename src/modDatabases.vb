@@ -84,6 +84,13 @@ Public Module modDatabases
             ' was written.
             AddColumnToTable(sTableName, "Date_Killed", AccessDataType_e.DATETIME_e, "DEFAULT NOW() NOT NULL")
 
+            '----------------------------------------------------------------------------------------
+            'Table tblVersion
+            '----------------------------------------------------------------------------------------
+            sTableName = "tblVersion"
+            CreateAccessTable(sTableName)
+            AddColumnToTable(sTableName, "MyVersion", AccessDataType_e.TEXT_e, "(50)")
+
             bResults = True
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "VerifyDatabase", ex.Message, Erl)
@@ -161,6 +168,7 @@ Public Module modDatabases
             Dim sValue As String = ""
 
             For Each Parameter As OleDbParameter In MyCommand.Parameters
+                sValue = MakeBlankIfNull(Parameter.Value)
                 If Parameter.Value Is Nothing Then
                     sValue = "''"
                 Else
@@ -202,7 +210,7 @@ Public Module modDatabases
                 If IsNumeric(oValue) Then
                     oResults = oValue
                 Else
-                    If oValue = "" Then
+                    If oValue.ToString = "" Then
                         If DoubleQuoteBlanks Then
                             oResults = """"""""
                         Else
@@ -210,7 +218,7 @@ Public Module modDatabases
                         End If
                     Else
                         If IsDate(oValue) Then
-                            oResults = Format(oValue, "yyyy-MM-dd HH:mm:ss")
+                            oResults = Format(CDate(oValue), "yyyy-MM-dd HH:mm:ss")
                         Else
                             If AddSingleQuotesIfString Then
                                 oResults = "'" & oValue.ToString.Replace("'", "''") & "'"
@@ -415,7 +423,7 @@ Public Module modDatabases
     ''' <summary>
     ''' Reads every row and keeps the MyVersion of the last one read. With no rows the result is "".
     ''' </summary>
-    Public Function GetApplicationVersion(Optional ByVal ID As Long = 0) As String
+    Public Function GetApplicationVersion(Optional ByRef ID As Long = 0) As String
         Dim sResults As String = ""          'Detail Declarations
         Dim myCommand As New OleDbCommand
         Dim myDataReader As OleDbDataReader

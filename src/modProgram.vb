@@ -5,6 +5,29 @@ Module modProgram
     Private msModuleName As String = "modProgram"
     Public gbOkToClose As Boolean = False
 
+    ''' <summary>
+    ''' Creates and opens the database, brings its schema up to this version, then runs the
+    ''' window the argument asks for: /settings, /log, or the Server window with none.
+    ''' </summary>
+    Public Sub Main()
+        Try
+            CreateDatabase()
+            ConnectToDatabase(db)
+            VerifyApplicationVersion()
+
+            Select Case Command().Trim.ToLower
+                Case "/settings"
+                    Application.Run(New frmSettings)
+                Case "/log"
+                    Application.Run(New frmLog)
+                Case Else
+                    Application.Run(New frmServer)
+            End Select
+        Catch ex As Exception
+            WriteToErrorLog(msModuleName, "Main", ex.Message, Erl)
+        End Try
+    End Sub
+
     Public Function GetDownloadsFolder() As String
         GetDownloadsFolder = ""
         Dim pszPath As IntPtr
@@ -85,6 +108,50 @@ Module modProgram
             WriteToErrorLog(msModuleName, "MakeBlankIfNull", ex.Message, Erl)
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' The twin of MakeBlankIfNull: Nothing, DBNull and blank give 0, anything else its number.
+    ''' A value that is not a number is logged and also gives 0.
+    ''' </summary>
+    Public Function MakeZeroIfNull(ByVal oValue As Object, Optional ByVal ValueIfNull As Object = 0) As Double
+
+        MakeZeroIfNull = 0
+
+        Try
+
+            If oValue Is Nothing Then
+
+            ElseIf IsDBNull(oValue) Then
+
+            ElseIf oValue.ToString.Trim = "" Then
+
+            Else
+                MakeZeroIfNull = CType(oValue, Double)
+            End If
+
+
+        Catch ex As Exception
+            WriteToErrorLog(msModuleName, "MakeZeroIfNull", ex.Message, Erl)
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Replaces whatever the file held with sText. A failure is logged and gives False.
+    ''' </summary>
+    Public Function WriteTextToFile(ByVal sText As String, ByVal sPath As String) As Boolean
+        WriteTextToFile = False
+        Try
+            File.WriteAllText(sPath, sText)
+            WriteTextToFile = True
+        Catch ex As Exception
+            WriteToErrorLog(msModuleName, "WriteTextToFile", ex.Message, Erl)
+        End Try
+    End Function
+
+    Public Function DoubleQuoteMyPath(ByVal sPath As String) As String
+        Return """" & sPath & """"
     End Function
 
     Public Function SetFolderRights(sFolder As String, sUser As String) As Boolean
