@@ -25,7 +25,6 @@ Module modServices
         ServiceControl = False
         Try
             MouseWait(MyForm)
-            If sServicePath = "" Then sServicePath = gsAppPath & "\MyService.exe"
 
             Select Case eFunction
                 Case ServiceFunction_enum.Start_e
@@ -35,6 +34,7 @@ Module modServices
                 Case ServiceFunction_enum.UnInstall_e
                     ServiceControl = RunServiceCommand("delete", sServiceName)
                 Case ServiceFunction_enum.Install_e
+                    If sServicePath = "" Then sServicePath = gsAppPath & "\MyService.exe"
                     Dim sArguments As String = "binPath= " & DoubleQuoteMyPath(sServicePath) & " DisplayName= " & DoubleQuoteMyPath(sDisplayName) & " start= auto"
                     If sPassword <> "" Then
                         PowerShellSetExecutionPolicy()
