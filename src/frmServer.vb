@@ -80,7 +80,7 @@ Public Class frmServer
                 End If
 
                 ' The row is deleted whatever KillMyProcess and AddLogEntry return.
-                DeleteMyRow("tblToKill", typ.ID, "ID")
+                DeleteMyRow("tblToKill", oItem.SubItems(0).Text, "ID")
 
             Next
         Catch ex As Exception

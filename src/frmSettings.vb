@@ -79,6 +79,15 @@ Public Class frmSettings
         End Try
     End Sub
 
+    Private Sub rbServiceAsUser_CheckedChanged(sender As Object, e As EventArgs) Handles rbServiceAsUser.CheckedChanged
+        Try
+            txtServiceUserName.Enabled = rbServiceAsUser.Checked
+            txtServicePassword.Enabled = rbServiceAsUser.Checked
+        Catch ex As Exception
+            Call WriteToErrorLog(msModuleName, "rbServiceAsUser_CheckedChanged", ex.Message, Erl)
+        End Try
+    End Sub
+
     Private Sub cmdServiceRemove_Click(sender As Object, e As EventArgs) Handles cmdServiceRemove.Click
         Try
             Call modServices.ServiceControl(txtServiceServiceName.Text, modServices.ServiceFunction_enum.UnInstall_e, Me, "", "", "", "", "")

@@ -174,7 +174,7 @@ Public Module modDatabases
                 Else
                     If IsNumeric(Parameter.Value) Then
                     Else
-                        If Parameter.Value = "" Then sValue = "''"
+                        If Parameter.Value.ToString = "" Then sValue = "''"
                     End If
                 End If
                 sSQL = sSQL.Replace(Parameter.ParameterName, ObjectToDatabase(sValue, False, True, False))

@@ -28,26 +28,40 @@ Public Class DatabaseTests
     <Fact>
     Public Sub TheServerWindowKillsEachRequestAndLogsIt()
         StartWithNewDatabase()
-        Dim oSleep As Process = Process.Start(New ProcessStartInfo("sleep", "60") With {.UseShellExecute = False})
-        Dim typRequest As New Process_Struc With {.Process_ID = oSleep.Id.ToString, .Session_ID = "1", .User_Name = "tester", .Process_Name = "sleep", .Title = "to kill"}
-        Assert.True(AddProcessToBeKilled(typRequest))
-        Assert.True(typRequest.ID > 0)
+        ' An earlier round's log row, so tblLog's IDs run ahead of tblToKill's.
+        Assert.True(AddLogEntry(New Process_Struc With {.Process_ID = "1", .Session_ID = "1", .User_Name = "", .Process_Name = "earlier", .Title = "", .Kill_Result = ""}))
+        Dim oSleeps As New List(Of Process)
+        For i As Integer = 1 To 2
+            Dim oSleep As Process = Process.Start(New ProcessStartInfo("sleep", "60") With {.UseShellExecute = False})
+            Dim typRequest As New Process_Struc With {.Process_ID = oSleep.Id.ToString, .Session_ID = "1", .User_Name = "tester", .Process_Name = "sleep", .Title = "to kill"}
+            Assert.True(AddProcessToBeKilled(typRequest))
+            oSleeps.Add(oSleep)
+        Next
 
         Using frm As New frmServer
             frm.Show()
-            Assert.Equal(1, frm.lstKill.Items.Count)
-            Assert.Equal(oSleep.Id.ToString, frm.lstKill.Items(0).SubItems(1).Text)
-            Assert.Equal("1", frm.lblListCount.Text)
+            Assert.Equal(2, frm.lstKill.Items.Count)
+            Assert.Equal(oSleeps(0).Id.ToString, frm.lstKill.Items(0).SubItems(1).Text)
+            Assert.Equal("2", frm.lblListCount.Text)
 
-            Tick(frm.Timer1)
-            Tick(frm.Timer1)
-            Tick(frm.Timer1)
+            For i As Integer = 1 To 3
+                Tick(frm.Timer1)
+            Next
 
-            Assert.True(oSleep.WaitForExit(5000))
+            For Each oSleep As Process In oSleeps
+                Assert.True(oSleep.WaitForExit(5000))
+            Next
             Assert.Equal(0, frm.lstKill.Items.Count)
+            Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM tblToKill"))
+
+            For i As Integer = 1 To 3
+                Tick(frm.Timer1)
+            Next
         End Using
-        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM tblToKill"))
-        Assert.Equal("Successful", Scalar("SELECT Kill_Result FROM tblLog WHERE Process_ID = '" & oSleep.Id & "'"))
+        For Each oSleep As Process In oSleeps
+            Assert.Equal("Successful", Scalar("SELECT Kill_Result FROM tblLog WHERE Process_ID = '" & oSleep.Id & "'"))
+        Next
+        Assert.Equal(3L, Scalar("SELECT COUNT(*) FROM tblLog"))
     End Sub
 
     <Fact>
@@ -132,11 +146,12 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub TheFullSQLShowsEachParameterValue()
-        Dim oCommand As New OleDbCommand("INSERT INTO tblLog (Process_ID, Title) VALUES (@Process_ID, @Title)", Nothing)
+        Dim oCommand As New OleDbCommand("INSERT INTO tblLog (Process_ID, Title, Date_Killed) VALUES (@Process_ID, @Title, @Date_Killed)", Nothing)
         oCommand.Parameters.AddWithValue("@Process_ID", 1234)
         oCommand.Parameters.AddWithValue("@Title", "Editor")
+        oCommand.Parameters.AddWithValue("@Date_Killed", DateToDB("1990-01-02 15:04:05"))
 
-        Assert.Equal("INSERT INTO tblLog (Process_ID, Title) VALUES (1234, ""Editor"")", ReturnFullSQLFromCommand(oCommand))
+        Assert.Equal("INSERT INTO tblLog (Process_ID, Title, Date_Killed) VALUES (1234, ""Editor"", 1990-01-02 15:04:05)", ReturnFullSQLFromCommand(oCommand))
     End Sub
 
 End Class

@@ -48,6 +48,30 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub RunAsSpecifiedUserInstallsTheServiceUnderThatAccount()
+        Dim sRecord As String = NewServiceManager() & "/GRPCService"
+        Using frm As New frmSettings
+            frm.Show()
+            frm.rbServiceAsUser.Checked = True
+            Assert.True(frm.txtServiceUserName.Enabled)
+            Assert.True(frm.txtServicePassword.Enabled)
+            frm.txtServiceUserName.Text = "svcuser"
+            frm.txtServicePassword.Text = "secret"
+            frm.txtServiceDisplayName.Text = "Killer Service"
+
+            RunHandler(frm, "cmdServiceInstall_Click")
+            Dim sLines As String() = File.ReadAllLines(sRecord)
+            Assert.Contains("obj=svcuser", sLines)
+            Assert.Contains("displayname=Killer Service", sLines)
+            Assert.DoesNotContain(sLines, Function(s) s.Contains("secret"))
+
+            frm.rbServiceAsSystem.Checked = True
+            Assert.False(frm.txtServiceUserName.Enabled)
+            Assert.False(frm.txtServicePassword.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheServiceManagerRefusesWhatWindowsRefuses()
         NewServiceManager()
         Using frm As New frmSettings
