@@ -119,18 +119,8 @@ Module modProgram
         MakeZeroIfNull = 0
 
         Try
-
-            If oValue Is Nothing Then
-
-            ElseIf IsDBNull(oValue) Then
-
-            ElseIf oValue.ToString.Trim = "" Then
-
-            Else
-                MakeZeroIfNull = CType(oValue, Double)
-            End If
-
-
+            Dim sValue As String = MakeBlankIfNull(oValue)
+            If sValue.Trim <> "" Then MakeZeroIfNull = CType(sValue, Double)
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "MakeZeroIfNull", ex.Message, Erl)
         End Try
