@@ -18,7 +18,7 @@ Public Class frmLog
         Dim bResult As Boolean = False
         Dim cmd As OleDb.OleDbCommand = New OleDb.OleDbCommand
         Me.Cursor = Cursors.WaitCursor
-        Dim reader As OleDb.OleDbDataReader
+        Dim reader As OleDb.OleDbDataReader = Nothing
 
         Try
             ' Cleared before the query runs, so on failure the list stays empty while the count
@@ -58,6 +58,7 @@ Public Class frmLog
             modErrorHandling.WriteToErrorLog(msModuleName, "LoadTheList", ex.Message, 0)
         Finally
             Me.Cursor = Cursors.Default
+            If reader IsNot Nothing Then reader.Close()
             reader = Nothing
             cmd.Dispose()
             cmd = Nothing

@@ -12,7 +12,7 @@ Public Class frmServer
     Private Function LoadTheList() As Boolean
         Dim rc As Boolean = False
         Dim cmd As New OleDb.OleDbCommand
-        Dim rd As OleDb.OleDbDataReader
+        Dim rd As OleDb.OleDbDataReader = Nothing
         Dim li As ListViewItem
         Dim sSQL As String
         Me.Cursor = Cursors.WaitCursor
@@ -46,6 +46,7 @@ Public Class frmServer
         Finally
             Me.Cursor = Cursors.Default
 
+            If rd IsNot Nothing Then rd.Close()
             rd = Nothing
 
             cmd.Dispose()

@@ -38,11 +38,10 @@ Public Class frmSettings
 
                 End If
             End If
+            Call SetStatus("Finished")
         Catch ex As Exception
             Call WriteToErrorLog(msModuleName, "cmdServiceRestart_Click", ex.Message, Erl)
             Call SetStatus("Something went wrong")
-        Finally
-            Call SetStatus("Finished")
         End Try
     End Sub
     Private Function SetStatus(ByVal sText As String, Optional cBackColor As Color = Nothing) As Boolean
@@ -193,6 +192,8 @@ Public Class frmSettings
             End If
         Catch ex As Exception
             Call modErrorHandling.WriteToErrorLog(msModuleName, "DownloadAndUpdate", ex.Message, Erl)
+        Finally
+            Me.Cursor = Cursors.Default
         End Try
 
         Return bFunctionReturnValue

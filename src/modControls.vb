@@ -45,6 +45,8 @@ Module modControls
 
                 End While
             End If
+            drItems.Close()
+            daRates.Dispose()
             Return True
         Catch ex As Exception
             Return False
@@ -337,6 +339,7 @@ ErrorHandler:
             Next
             '*** Now there is a string to copy to the clipboard
             Clipboard.SetText(ClipString)
+            CopyListViewToClipBoard = True
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "CopyListViewToClipBoard", ex.Message, Erl)
         End Try
@@ -372,6 +375,7 @@ ErrorHandler:
             Next
             '*** Now there is a string to copy to the clipboard
             Clipboard.SetText(ClipString)
+            CopyListViewToClipBoard2 = True
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "CopyListViewToClipBoard2", ex.Message, Erl)
         End Try
@@ -565,6 +569,7 @@ ErrorHandler:
                             itm.Selected = True
                             itm.EnsureVisible()
                             MyListView.Focus() 'also set focus if needed
+                            FindNextInListView = True
                             Exit Function
                         End If
                     Next
@@ -573,7 +578,7 @@ ErrorHandler:
             '*** If we got here, no match was found
             If MsgBox("Reach the end. Start from the top?", vbYesNo) = vbYes Then
                 SelectUnselectListViewItems(MyListView, False)
-                FindNextInListView(MyListView, sTextToFind)
+                FindNextInListView = FindNextInListView(MyListView, sTextToFind)
             Else
                 Exit Function
             End If
@@ -626,6 +631,7 @@ ErrorHandler:
                     ' Focusing the item as well moves the keyboard focus rectangle to it.
                     li.Focused = True
                     li.EnsureVisible()
+                    SelectItemInListViewByID = True
                     Exit Function
                 End If
             Next

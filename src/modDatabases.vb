@@ -426,7 +426,7 @@ Public Module modDatabases
     Public Function GetApplicationVersion(Optional ByRef ID As Long = 0) As String
         Dim sResults As String = ""          'Detail Declarations
         Dim myCommand As New OleDbCommand
-        Dim myDataReader As OleDbDataReader
+        Dim myDataReader As OleDbDataReader = Nothing
 
         Try
 
@@ -449,6 +449,7 @@ Public Module modDatabases
         Finally
             myCommand.Dispose()
             myCommand = Nothing
+            If myDataReader IsNot Nothing Then myDataReader.Close()
             myDataReader = Nothing
         End Try
 
@@ -612,9 +613,11 @@ Public Module modDatabases
 
         Try
 
-            If ConnectToDatabase(db) Then
+            If MyDatabase Is Nothing Then MyDatabase = db
+
+            If ConnectToDatabase(MyDatabase) Then
                 Using cmd As New OleDbCommand
-                    cmd.Connection = db
+                    cmd.Connection = MyDatabase
                     Dim sSQL As String = ""
                     sSQL = sSQL & " ALTER TABLE " & ForeignTable & " "
                     sSQL = sSQL & " ADD CONSTRAINT " & sRelationshipName & " "

@@ -7,7 +7,7 @@ Module modPowerShell
         Try
             Dim sCmdText As String = ""
             sCmdText = sCmdText & vbNewLine
-            sCmdText = sCmdText & "powershell Set-ExecutionPolicy RemoteSigned  | echo $shell.sendkeys(""Y"")" & vbNewLine
+            sCmdText = sCmdText & "powershell Set-ExecutionPolicy RemoteSigned -Force" & vbNewLine
 
             Dim sBatPath = My.Application.Info.DirectoryPath & "\SetRight.bat"
             If WriteTextToFile(sCmdText, sBatPath) = True Then
@@ -28,8 +28,8 @@ Module modPowerShell
 
 
     ''' <summary>
-    ''' Builds a script that grants the account the logon-as-a-service right, writes it to a fixed
-    ''' path and runs it elevated. Returns the script text once built, whatever happens afterwards.
+    ''' Builds a script that grants the account the logon-as-a-service right, writes it to the temp
+    ''' folder in the program's own folder, not a shared one, and runs it elevated. Returns the script text once built, whatever happens afterwards.
     ''' </summary>
     Public Function AllowLogOnAsServiceText(ByVal sUserName As String) As String
         AllowLogOnAsServiceText = ""
@@ -139,7 +139,7 @@ Module modPowerShell
             ' The script's folder must exist before it is written; errors creating it are
             ' swallowed.
             MakeMyTempFolder()
-            Dim sdolLAS = "c:\zaldatia\temp\AllowLAS.ps1"
+            Dim sdolLAS = gsAppPath & "\temp\AllowLAS.ps1"
             If WriteTextToFile(scriptText, sdolLAS) Then
                 ' The account name is passed as a literal argument to the script file, never as command text
                 Dim sArguments = "-File " & DoubleQuoteMyPath(sdolLAS) & " """ & Replace(sUserName, """", "") & """"
@@ -194,7 +194,7 @@ Module modPowerShell
 
         Try
             ' Create the directory if it does not exist
-            Directory.CreateDirectory("c:\zaldatia\temp")
+            Directory.CreateDirectory(gsAppPath & "\temp")
         Catch ex As Exception
 
         End Try

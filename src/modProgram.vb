@@ -86,8 +86,8 @@ Module modProgram
     End Function
 
     ''' <summary>
-    ''' Nothing and DBNull both give ""; a value CType cannot turn into a String is logged and also
-    ''' gives "".
+    ''' Nothing and DBNull both give ValueIfNull; a value CType cannot turn into a String is logged
+    ''' and gives "".
     ''' </summary>
     Public Function MakeBlankIfNull(ByVal oValue As Object, Optional ByVal ValueIfNull As Object = "") As String
 
@@ -96,9 +96,9 @@ Module modProgram
         Try
 
             If oValue Is Nothing Then
-
+                MakeBlankIfNull = ValueIfNull
             ElseIf IsDBNull(oValue) Then
-
+                MakeBlankIfNull = ValueIfNull
             Else
                 MakeBlankIfNull = CType(oValue, String)
             End If

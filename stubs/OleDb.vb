@@ -111,7 +111,7 @@ Namespace Global.System.Data.OleDb
 
     ''' <summary>
     ''' Holds every row of the result, so no statement stays open on the connection after the
-    ''' query (the program never closes its readers).
+    ''' query; Close lets the rows go.
     ''' </summary>
     Public Class OleDbDataReader
         Private mcolRows As New List(Of Object())
@@ -139,6 +139,10 @@ Namespace Global.System.Data.OleDb
             miRow += 1
             Return miRow < mcolRows.Count
         End Function
+
+        Public Sub Close()
+            mcolRows.Clear()
+        End Sub
 
         Default Public ReadOnly Property Item(ByVal sName As String) As Object
             Get

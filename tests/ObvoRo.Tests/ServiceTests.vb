@@ -50,6 +50,8 @@ Public Class ServiceTests
     <Fact>
     Public Sub RunAsSpecifiedUserInstallsTheServiceUnderThatAccount()
         Dim sRecord As String = NewServiceManager() & "/GRPCService"
+        Dim sScript As String = gsAppPath & "\temp\AllowLAS.ps1"
+        File.Delete(sScript)
         Using frm As New frmSettings
             frm.Show()
             frm.rbServiceAsUser.Checked = True
@@ -64,6 +66,8 @@ Public Class ServiceTests
             Assert.Contains("obj=svcuser", sLines)
             Assert.Contains("displayname=Killer Service", sLines)
             Assert.DoesNotContain(sLines, Function(s) s.Contains("secret"))
+            ' The logon-right script is kept in the program's own folder, not a shared one.
+            Assert.Contains("param($accountToAdd)", File.ReadAllText(sScript))
 
             frm.rbServiceAsSystem.Checked = True
             Assert.False(frm.txtServiceUserName.Enabled)
