@@ -29,7 +29,8 @@ Module modPowerShell
 
     ''' <summary>
     ''' Builds a script that grants the account the logon-as-a-service right, writes it to the temp
-    ''' folder in the program's own folder, not a shared one, and runs it elevated. Returns the script text once built, whatever happens afterwards.
+    ''' folder in the program's own folder, not a shared one, and runs it elevated. Returns the
+    ''' script text once built, whatever happens afterwards.
     ''' </summary>
     Public Function AllowLogOnAsServiceText(ByVal sUserName As String) As String
         AllowLogOnAsServiceText = ""
