@@ -1,5 +1,5 @@
 Module modErrorHandling
-	Public Function WriteToErrorLog(ByVal sModulemName As String, sRoutine As String,
+	Public Function WriteToErrorLog(ByVal sModuleName As String, sRoutine As String,
 	 sText As String, Optional ERL As Long = 0) As Boolean
 		Dim oStreamWriter As System.IO.StreamWriter
 		Dim sFileName As String
@@ -10,15 +10,15 @@ Module modErrorHandling
 		' throwing, so callers can use it inside their own Catch blocks.
 		Try
 
-			Dim sErrorTime As String = ""
-			sErrorTime = sErrorTime & "Date/Time: " & Format(Now, "yyyy-MM-dd HH:mm:ss") & vbCrLf
-			sErrorTime = sErrorTime & "Module Name: " & sModulemName & vbCrLf
-			sErrorTime = sErrorTime & "Routine: " & sRoutine & vbCrLf
-			sErrorTime = sErrorTime & "Line Number: " & ERL & vbCrLf
-			sErrorTime = sErrorTime & "Message: " & sText & vbCrLf
-			sErrorTime = sErrorTime & "----------------------------------------------" & vbCrLf & vbCrLf
+			Dim sErrorEntry As String = ""
+			sErrorEntry = sErrorEntry & "Date/Time: " & Format(Now, "yyyy-MM-dd HH:mm:ss") & vbCrLf
+			sErrorEntry = sErrorEntry & "Module Name: " & sModuleName & vbCrLf
+			sErrorEntry = sErrorEntry & "Routine: " & sRoutine & vbCrLf
+			sErrorEntry = sErrorEntry & "Line Number: " & ERL & vbCrLf
+			sErrorEntry = sErrorEntry & "Message: " & sText & vbCrLf
+			sErrorEntry = sErrorEntry & "----------------------------------------------" & vbCrLf & vbCrLf
 
-			Debug.Print(sErrorTime)
+			Debug.Print(sErrorEntry)
 
 			sFileName = My.Application.Info.DirectoryPath & "\ErrorLog.txt"
 
@@ -33,7 +33,7 @@ Module modErrorHandling
 			End If
 
 			' The entry already ends with a blank line; the extra vbCrLf adds another.
-			oStreamWriter.Write(sErrorTime & vbCrLf)
+			oStreamWriter.Write(sErrorEntry & vbCrLf)
 			oStreamWriter.Flush()
 			oStreamWriter.Close()
 			oStreamWriter = Nothing
