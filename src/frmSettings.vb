@@ -106,8 +106,8 @@ Public Class frmSettings
     Private Sub TimerService_Tick(sender As Object, e As EventArgs) Handles TimerService.Tick
         Try
             Dim sStatus As String = ""
-            Dim colMyProcess As New ServiceController
-            With colMyProcess
+            Dim oService As New ServiceController
+            With oService
                 .ServiceName = txtServiceServiceName.Text
                 .MachineName = "."
                 .Refresh()

@@ -31,8 +31,8 @@ Module modControls
             ' Rows with a null text field are skipped. A null ID still passes and becomes an empty
             ' Value, because DBNull converts to "".
             sSQL &= "WHERE       [" & sTextField.Replace("]", "]]") & "] is not null "
-            Dim daRates As New OleDb.OleDbCommand(sSQL, db)
-            Dim drItems As OleDb.OleDbDataReader = daRates.ExecuteReader()
+            Dim cmdItems As New OleDb.OleDbCommand(sSQL, db)
+            Dim drItems As OleDb.OleDbDataReader = cmdItems.ExecuteReader()
             ' Items are cleared only after ExecuteReader succeeds, so a failing query returns
             ' False and leaves the old list in place.
             MyComboBox.Items.Clear()
@@ -46,7 +46,7 @@ Module modControls
                 End While
             End If
             drItems.Close()
-            daRates.Dispose()
+            cmdItems.Dispose()
             Return True
         Catch ex As Exception
             Return False
@@ -385,16 +385,16 @@ ErrorHandler:
         '*** uses the argument img to make a bitmap bmp with opacity
         Dim bmp As New System.Drawing.Bitmap(img.Width, img.Height)
         Try
-            Dim graphics__1 As Graphics = Graphics.FromImage(bmp)
+            Dim oGraphics As Graphics = Graphics.FromImage(bmp)
             Dim colormatrix As New ColorMatrix()
             ' Matrix33 scales alpha and leaves colours unchanged. 1 keeps the image as is, 0.5
             ' halves each pixel's opacity, and 0 makes it fully transparent.
             colormatrix.Matrix33 = opacityvalue
             Dim imgAttribute As New ImageAttributes()
             imgAttribute.SetColorMatrix(colormatrix, ColorMatrixFlag.[Default], ColorAdjustType.Bitmap)
-            graphics__1.DrawImage(img, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, img.Width, img.Height, _
+            oGraphics.DrawImage(img, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, img.Width, img.Height, _
            GraphicsUnit.Pixel, imgAttribute)
-            graphics__1.Dispose()
+            oGraphics.Dispose()
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "ChangeOpacity", ex.Message, Erl)
         End Try

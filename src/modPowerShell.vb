@@ -140,10 +140,10 @@ Module modPowerShell
             ' The script's folder must exist before it is written; errors creating it are
             ' swallowed.
             MakeMyTempFolder()
-            Dim sdolLAS = gsAppPath & "\temp\AllowLAS.ps1"
-            If WriteTextToFile(scriptText, sdolLAS) Then
+            Dim sScriptPath = gsAppPath & "\temp\AllowLAS.ps1"
+            If WriteTextToFile(scriptText, sScriptPath) Then
                 ' The account name is passed as a literal argument to the script file, never as command text
-                Dim sArguments = "-File " & DoubleQuoteMyPath(sdolLAS) & " """ & Replace(sUserName, """", "") & """"
+                Dim sArguments = "-File " & DoubleQuoteMyPath(sScriptPath) & " """ & Replace(sUserName, """", "") & """"
                 Dim sPowerShellPath As String = "C:\Windows\System32\WindowsPowerShell\v1.0\powershell.exe"
                 ' Without powershell.exe at this fixed path nothing runs and nothing is logged.
                 If File.Exists(sPowerShellPath) Then RunThisElevated(sPowerShellPath, sArguments)
