@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 
 Module modDataInAndOut
-    Private msModuleName As String = "AAAAAAAAAAA"
+    Private msModuleName As String = "modDataInAndOut"
 #Region "Process Table"
     ''' <summary>
     ''' The fields match the columns of tblToKill and tblLog. Date_Modified and Date_Killed are
