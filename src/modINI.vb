@@ -40,15 +40,14 @@ Module modINI
     Public Sub WriteIni(ByVal Section As String, ByVal ParamName As String, ByVal ParamVal As String, Optional ByVal FilePath As String = "")
         If FilePath = "" Then FilePath = gsIniFilePath
 
-        Dim sec As String = Section, name As String = ParamName, val As String = ParamVal, path As String = FilePath
-        Dim ret = WritePrivateProfileString(sec, name, val, path)
+        WritePrivateProfileString(Section, ParamName, ParamVal, FilePath)
     End Sub
 
     Public Function ReadIni(Section As String, ParamName As String, ByVal ParamDefault As String, Optional ByVal FilePath As String = "") As String
         If FilePath = "" Then FilePath = gsIniFilePath
         Dim ParamVal As String
         ParamVal = Space(1024)
-        Dim retVal As Long
+        Dim retVal As Integer
         Dim iParamValLen As Integer
 
         iParamValLen = Len(ParamVal)
@@ -57,7 +56,7 @@ Module modINI
         ' and returns the count copied, so Left drops the padding; longer values come back
         ' truncated.
         retVal = GetPrivateProfileString(Section, ParamName, ParamDefault, ParamVal, iParamValLen, FilePath)
-        Return Left(ParamVal, CInt(retVal))
+        Return Left(ParamVal, retVal)
 
     End Function
 
