@@ -170,7 +170,6 @@ Module modControls
 
         Dim i As Integer
         Dim startPoint As Integer
-        Dim Versucht As Integer
         Dim typedInput As String
 
 

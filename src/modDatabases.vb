@@ -392,8 +392,6 @@ Public Module modDatabases
     ''' </summary>
     Public Function VerifyApplicationVersion() As Boolean
         Dim bResults As Boolean = False          'Detail Declarations
-        Dim myCommand As New OleDbCommand
-        Dim myDataReader As OleDbDataReader
 
 
         Try
@@ -412,10 +410,6 @@ Public Module modDatabases
 
         Catch ex As Exception
             WriteToErrorLog(msModuleName, "VerifyApplicationVersion", ex.Message, Erl)
-        Finally
-            myCommand.Dispose()
-            myCommand = Nothing
-            myDataReader = Nothing
         End Try
 
         Return bResults
@@ -509,7 +503,7 @@ Public Module modDatabases
     ''' insert. Call it on the connection that did the insert, immediately afterwards.
     ''' </summary>
     Public Function GetIdFromCommand(ByRef MyCommand As Object) As Long
-        Dim lResults As String = 0
+        Dim lResults As Long = 0
         Try
 
             MyCommand.CommandText = "Select @@Identity"
